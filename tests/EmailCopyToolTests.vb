@@ -55,6 +55,7 @@ Public Class EmailCopyToolTests
         Dim page As String = _site.GetPage("?edit=1")
         Assert.Equal("The e-mails are copied each time this page is shown.", Site.Text(page, "Module2_lblMessage_01"))
         Assert.Equal("E-mail copied for 4 users.", Site.Text(page, "Module2_lblMessage_02"))
+        Assert.Contains("Module2_pan", page)
         Assert.Equal(Emails, Copied("ContactEmail"))
 
         _site.Reset(<setting module="2" name="Always" value="True"/>)

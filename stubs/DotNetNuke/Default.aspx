@@ -1,4 +1,5 @@
 <%@ Page Language="C#" Inherits="DotNetNuke.DefaultPage" AutoEventWireup="false" %>
+<%-- Stand-in for DNN's page: DefaultPage.vb places the modules. --%>
 <!DOCTYPE html>
 <html>
 <head><title>Portal</title></head>

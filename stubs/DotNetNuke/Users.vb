@@ -46,7 +46,6 @@ End Namespace
 Namespace Entities.Profile
 
     Public Class ProfilePropertyDefinition
-        Public Property PropertyName As String
     End Class
 
     Public Class ProfileController
@@ -54,7 +53,7 @@ Namespace Entities.Profile
         ''' <summary>Nothing when the portal defines no profile property of that name.</summary>
         Public Shared Function GetPropertyDefinitionByName(ByVal portalId As Integer, ByVal propertyName As String) As ProfilePropertyDefinition
             If PortalData.Load().<property>.Any(Function(p) p.@name = propertyName) Then
-                Return New ProfilePropertyDefinition With {.PropertyName = propertyName}
+                Return New ProfilePropertyDefinition
             End If
             Return Nothing
         End Function
