@@ -49,7 +49,7 @@ Friend Module PortalData
     End Sub
 
     Private Function OwnedSettings(ByVal portal As XElement, ByVal owner As String, ByVal id As Integer) As IEnumerable(Of XElement)
-        Return portal.<setting>.Where(Function(s) s.Attribute(owner) IsNot Nothing AndAlso s.Attribute(owner).Value = CStr(id)).ToList()
+        Return portal.<setting>.Where(Function(s) s.Attribute(owner)?.Value = CStr(id))
     End Function
 
     Public Function Users(ByVal portal As XElement) As ArrayList
