@@ -93,9 +93,9 @@ Public Class Settings
         Try
             ' The key must match the one used in View.Bind; removing it makes the next view
             ' recount the users.
-            If Not DataCache.GetCache("dorvezo_UsersCountries" & "_liste") Is Nothing Then
+            If Not DataCache.GetCache("dorvezo_UsersCountries" & "_liste_" & PortalId) Is Nothing Then
 
-                DataCache.RemoveCache("dorvezo_UsersCountries" & "_liste")
+                DataCache.RemoveCache("dorvezo_UsersCountries" & "_liste_" & PortalId)
 
             End If
 

@@ -89,7 +89,7 @@ Public Class View
         Dim dv As DataView
 
 
-        If DataCache.GetCache("dorvezo_UsersCountries" & "_liste") Is Nothing Then
+        If DataCache.GetCache("dorvezo_UsersCountries" & "_liste_" & PortalId) Is Nothing Then
 
             Dim userController As New UserController
 
@@ -141,14 +141,14 @@ Public Class View
 
             End If
 
-            ' The counts are rebuilt at most once a minute, or sooner after the settings button
+            ' Each portal's counts are rebuilt at most once a minute, or sooner after the settings button
             ' clears this key.
-            DataCache.SetCache("dorvezo_UsersCountries" & "_liste", dt, New TimeSpan(0, 1, 0))
+            DataCache.SetCache("dorvezo_UsersCountries" & "_liste_" & PortalId, dt, New TimeSpan(0, 1, 0))
 
 
         Else
 
-            dt = CType(DataCache.GetCache("dorvezo_UsersCountries" & "_liste"), DataTable)
+            dt = CType(DataCache.GetCache("dorvezo_UsersCountries" & "_liste_" & PortalId), DataTable)
 
         End If
 
