@@ -71,6 +71,13 @@ Public Class EmailCopyToolTests
             End Try
         Loop
         Assert.Equal(Emails, Copied("ContactEmail"))
+
+        ' A copy that fails on the background thread (here at a user with no id) leaves the site serving.
+        _site.Reset(<setting module="2" name="Always" value="True"/>, <user name="Eve Ray" email="eve@test.example"/>)
+        _site.GetPage("")
+        Threading.Thread.Sleep(2000)
+        _site.Reset()
+        Assert.Equal("Members of ", Site.Text(_site.GetPage(""), "Module3_Headline"))
     End Sub
 
 End Class

@@ -84,23 +84,26 @@ Public Class Tool
 
 
     Public Sub Execute()
+        Try
+
+            If ProfileController.GetPropertyDefinitionByName(_PortalId, _PropertyName) Is Nothing Then
+                Exit Sub
+            End If
 
 
-        If ProfileController.GetPropertyDefinitionByName(_PortalId, _PropertyName) Is Nothing Then
-            Exit Sub
-        End If
+            Dim objUsers As New ArrayList
+            Dim objUser As UserInfo
+            objUsers = UserController.GetUsers(_PortalId)
 
+            For Each objUser In objUsers
 
-        Dim objUsers As New ArrayList
-        Dim objUser As UserInfo
-        objUsers = UserController.GetUsers(_PortalId)
+                objUser.Profile.SetProfileProperty(_PropertyName, objUser.Email)
+                ProfileController.UpdateUserProfile(objUser)
+            Next
 
-        For Each objUser In objUsers
-
-            objUser.Profile.SetProfileProperty(_PropertyName, objUser.Email)
-            ProfileController.UpdateUserProfile(objUser)
-        Next
-
+        Catch exc As Exception    'An exception left unhandled on this thread would end the web process
+            Exceptions.LogException(exc)
+        End Try
     End Sub
 
 End Class

@@ -25,9 +25,14 @@ Namespace Services.Exceptions
 
     Public Module Exceptions
 
+        ''' <summary>Writes the exception to the server's error output.</summary>
+        Public Sub LogException(ByVal exc As Exception)
+            Console.Error.WriteLine(exc)
+        End Sub
+
         ''' <summary>Logs the exception and shows its message in place of the control's content.</summary>
         Public Sub ProcessModuleLoadException(ByVal ctrl As Control, ByVal exc As Exception)
-            Console.Error.WriteLine(exc)
+            LogException(exc)
             Dim message As New Label With {.CssClass = "NormalRed", .Text = HttpUtility.HtmlEncode("Error: " & exc.Message)}
             If TypeOf ctrl Is Page Then
                 CType(ctrl, Page).Form.Controls.AddAt(0, message)
