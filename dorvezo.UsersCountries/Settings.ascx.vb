@@ -37,13 +37,10 @@ Public Class Settings
             ' Loading only on the first request keeps the choices made before a postback.
             If Not Page.IsPostBack Then ' Ajout à effectuer seulement la première fois que la page est chargée
 
-                Dim HideNumbers As Boolean
-
                 ' A missing setting converts to Nothing, which compares equal to "", so the
                 ' checkbox keeps its default.
                 If CStr(TabModuleSettings("HideNumbers")) <> "" Then
-                    HideNumbers = CType(TabModuleSettings("HideNumbers"), Boolean)
-                    cbNumbers.Checked = HideNumbers
+                    cbNumbers.Checked = CType(TabModuleSettings("HideNumbers"), Boolean)
 
                 End If
 
@@ -76,7 +73,7 @@ Public Class Settings
 
                 ' update the sort
 
-                Controller.UpdateTabModuleSetting(TabModuleId, "Sort", rblSort.SelectedValue)
+                controller.UpdateTabModuleSetting(TabModuleId, "Sort", rblSort.SelectedValue)
 
 
             End If

@@ -46,7 +46,7 @@ Public Class View
             If Settings.Item("HideNumbers") = "" Then
                 Return False
             Else
-                Return CType(CType(Settings("HideNumbers"), Boolean), Boolean)
+                Return CType(Settings("HideNumbers"), Boolean)
             End If
         End Get
     End Property
@@ -121,7 +121,7 @@ Public Class View
 
             dt.Columns.Add("country", GetType(String))
             ' Typed as Integer so "count DESC" sorts by number; as text, 10 would sort before 9.
-            dt.Columns.Add("count", (New Integer().GetType()))
+            dt.Columns.Add("count", GetType(Integer))
 
             Dim myEnumerator As IDictionaryEnumerator = hashTable.GetEnumerator()
 
