@@ -12,8 +12,6 @@ Public Class View
         Try
             lblMessage_02.Text = ""
             If Not IsPostBack Then
-                Dim objModules As New Entities.Modules.ModuleController
-
                 If Not Settings("ProfileName") Is Nothing Then
                     txtProfilename.Text = CStr(Settings("ProfileName"))
                 Else
@@ -26,14 +24,14 @@ Public Class View
                         pan.Visible = True
                         Execute(PortalId, txtProfilename.Text)
                     Else
-                        Dim CurrentThread As Thread
+                        Dim CopyThread As Thread
                         Dim Tool As New Tool
                         Tool._PortalId = PortalId
                         Tool._PropertyName = txtProfilename.Text
 
                         pan.Visible = False
-                        CurrentThread = New Thread(AddressOf Tool.Execute)
-                        CurrentThread.Start()
+                        CopyThread = New Thread(AddressOf Tool.Execute)
+                        CopyThread.Start()
                     End If
                 Else
                     lblMessage_01.Text = Localization.GetString("lblMessage_01", LocalResourceFile)
@@ -62,7 +60,7 @@ Public Class View
             Exit Sub
         End If
 
-        Dim objUsers As New ArrayList
+        Dim objUsers As ArrayList
         Dim objUser As UserInfo
         objUsers = UserController.GetUsers(PortalId)
 
@@ -72,7 +70,7 @@ Public Class View
             ProfileController.UpdateUserProfile(objUser)
         Next
 
-        lblMessage_02.Text = String.Format(Localization.GetString("ItemsCount", LocalResourceFile), CStr(objUsers.Count))
+        lblMessage_02.Text = String.Format(Localization.GetString("ItemsCount", LocalResourceFile), objUsers.Count)
     End Sub
 
 End Class
@@ -91,7 +89,7 @@ Public Class Tool
             End If
 
 
-            Dim objUsers As New ArrayList
+            Dim objUsers As ArrayList
             Dim objUser As UserInfo
             objUsers = UserController.GetUsers(_PortalId)
 
