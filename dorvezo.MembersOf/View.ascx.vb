@@ -59,7 +59,6 @@ Public Class View
 
                 Dim objRoles As New Roles.RoleController
                 Dim objRole As Roles.RoleInfo
-                Dim objUsers As New Users.UserController
 
                 objRole = objRoles.GetRoleByName(PortalId, CStr(Settings("SecRole")))
                 If Not objRole Is Nothing Then
@@ -69,7 +68,6 @@ Public Class View
                     ' current members.
                     repUsers.DataSource = RoleUsers
                     repUsers.DataBind()
-                Else
                 End If
             End If
         Catch exc As Exception
