@@ -55,8 +55,8 @@ Namespace Common.Utilities
             Return HttpRuntime.Cache(cacheKey)
         End Function
 
-        Public Shared Sub SetCache(ByVal cacheKey As String, ByVal objObject As Object, ByVal duration As TimeSpan)
-            HttpRuntime.Cache.Insert(cacheKey, objObject, Nothing, DateTime.UtcNow.Add(duration), Cache.NoSlidingExpiration)
+        Public Shared Sub SetCache(ByVal cacheKey As String, ByVal value As Object, ByVal duration As TimeSpan)
+            HttpRuntime.Cache.Insert(cacheKey, value, Nothing, DateTime.UtcNow.Add(duration), Cache.NoSlidingExpiration)
         End Sub
 
         Public Shared Sub RemoveCache(ByVal cacheKey As String)
